@@ -27,7 +27,7 @@ Public Class Form1
   Dim JogoAtualizado As String = "1"
 
   Dim h As System.Net.WebClient = New System.Net.WebClient()
-  Dim Host As String = h.DownloadString("https://config.example/raw/hosts")
+  Dim Host As String = h.DownloadString(My.Settings.Hosts)
 
   Dim Updater As String
   Dim SiteCliente As String
@@ -793,7 +793,7 @@ Public Class Form1
       Aes.IV = Icr.GetBytes(16)
       Using mstrm As New System.IO.MemoryStream
         Using cstrm As New System.Security.Cryptography.CryptoStream _
-              (mstrm, Aes.CreateEncryptor, Security.Cryptography.CryptoStreamMode.Write)
+              (mstrm, Aes.CreateEncryptor, System.Security.Cryptography.CryptoStreamMode.Write)
           cstrm.Write(stub, 0, stub.Length)
           cstrm.Close()
         End Using
@@ -814,7 +814,7 @@ Public Class Form1
       Aes.IV = Icr.GetBytes(16)
       Using mstrm As New System.IO.MemoryStream
         Using cstrm As New System.Security.Cryptography.CryptoStream _
-              (mstrm, Aes.CreateDecryptor, Security.Cryptography.CryptoStreamMode.Write)
+              (mstrm, Aes.CreateDecryptor, System.Security.Cryptography.CryptoStreamMode.Write)
           cstrm.Write(stub, 0, stub.Length)
           cstrm.Close()
         End Using

@@ -38,6 +38,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://config.example/raw/hosts")> _
+        Public ReadOnly Property Hosts() As String
+            Get
+                Return CType(Me("Hosts"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
