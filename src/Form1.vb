@@ -407,7 +407,7 @@ Public Class Form1
       ESPERA(100)
     End While
 
-    Dim ThreadChecagem As Thread = New Thread(New ThreadStart(AddressOf ChecarAtualizacaoLauncher))
+    Dim ThreadChecagem As Thread = New Thread(New ThreadStart(Sub() Me.Invoke(New MethodInvoker(AddressOf Me.ChecarAtualizacaoLauncher))))
     ThreadChecagem.IsBackground = True
     ThreadChecagem.Start()
   End Sub
