@@ -105,7 +105,7 @@ Public Class Form1
                            "\d3dx9_43.dll") Or Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) +
                            "\D3DX9_43.dll") Then
       Try
-        If File.Exists(AppData + "\directx.zip") = False Then
+        If File.Exists(AppData + "\directx.zip") = True Then
           System.IO.File.Delete(AppData + "\directx.zip")
         End If
       Catch ex As Exception
@@ -170,6 +170,7 @@ Public Class Form1
       If DecryptedDownloadUrlUpdater = "" Then
         MsgBox("Erro:LN145 Não foi possivel atualizar! Favor baixe a nova versão do site do jogo")
         Me.Invoke(New MethodInvoker(AddressOf Me.Close))
+        Exit Sub
       End If
       Dim w = New WebClient
       AddHandler w.DownloadProgressChanged, AddressOf BaixandoUpdater
@@ -341,21 +342,21 @@ Public Class Form1
     Dim BaixadoF As Double = [Double].Parse(e.BytesReceived.ToString())
     Dim TodoF As Double = [Double].Parse(e.TotalBytesToReceive.ToString())
     Dim Percentagem As Double = BaixadoF / TodoF * 100
-    BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
+    If TodoF > 0 Then BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
   End Sub
 
   Private Sub BaixandoUpdater(sender As Object, e As System.Net.DownloadProgressChangedEventArgs)
     Dim BaixadoF As Double = [Double].Parse(e.BytesReceived.ToString())
     Dim TodoF As Double = [Double].Parse(e.TotalBytesToReceive.ToString())
     Dim Percentagem As Double = BaixadoF / TodoF * 100
-    BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
+    If TodoF > 0 Then BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
   End Sub
 
   Private Sub BaixandoBin(sender As Object, e As System.Net.DownloadProgressChangedEventArgs)
     Dim BaixadoF As Double = [Double].Parse(e.BytesReceived.ToString())
     Dim TodoF As Double = [Double].Parse(e.TotalBytesToReceive.ToString())
     Dim Percentagem As Double = BaixadoF / TodoF * 100
-    BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
+    If TodoF > 0 Then BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
   End Sub
 
 
@@ -363,7 +364,7 @@ Public Class Form1
     Dim BaixadoF As Double = [Double].Parse(e.BytesReceived.ToString())
     Dim TodoF As Double = [Double].Parse(e.TotalBytesToReceive.ToString())
     Dim Percentagem As Double = BaixadoF / TodoF * 100
-    BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
+    If TodoF > 0 Then BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
   End Sub
 
   Private Sub TerminouDownloadDirectX(sender As Object, x As System.ComponentModel.AsyncCompletedEventArgs)
@@ -388,6 +389,11 @@ Public Class Form1
     End If
 
     Dim dd As String = AppData + "\directx.zip"
+    If x.Error IsNot Nothing Then
+      MsgBox("Erro:LN99 Não foi possivel instalar o DirectX, reinicie seu computador")
+      Me.Invoke(New MethodInvoker(AddressOf Me.Close))
+      Exit Sub
+    End If
     ZipFile.ExtractToDirectory(dd, pasta)
     If File.Exists(dd) = True Then
       System.IO.File.Delete(dd)
@@ -417,6 +423,11 @@ Public Class Form1
     Console.WriteLine("The initial string: '{0}'", s)
     s = Nome.Replace(" ", "_")
     Console.WriteLine("The final string: '{0}'", s)
+    If x.Error IsNot Nothing Then
+      MsgBox("Erro:LN145 Não foi possivel atualizar! Favor baixe a nova versão do site do jogo")
+      Me.Invoke(New MethodInvoker(AddressOf Me.Close))
+      Exit Sub
+    End If
 
     If Not IO.File.Exists(Application.StartupPath + "\Update.exe") Then
       ChecarAtualizacaoLauncher()
@@ -450,9 +461,10 @@ Public Class Form1
       MkDir(AppData + "\bin")
     End If
 
-    If Not IO.File.Exists(zip) Then
+    If x.Error IsNot Nothing Or Not IO.File.Exists(zip) Then
       MsgBox("Erro:LN363 Não foi possível atualizar, tente novamente e caso o erro persista baixe a nova versão do site do jogo!")
       Me.Invoke(New MethodInvoker(AddressOf Me.Close))
+      Exit Sub
     End If
 
     ZipFile.ExtractToDirectory(zip, pasta)
@@ -503,6 +515,11 @@ Public Class Form1
   End Sub
 
   Private Sub TerminouDownloadRsc(sender As Object, x As System.ComponentModel.AsyncCompletedEventArgs)
+    If x.Error IsNot Nothing Then
+      MsgBox("Erro:LN363 Não foi possível atualizar, tente novamente e caso o erro persista baixe a nova versão do site do jogo!")
+      Me.Invoke(New MethodInvoker(AddressOf Me.Close))
+      Exit Sub
+    End If
     JogoAtualizado = "1"
     AtualizarTxtJogo()
 
@@ -674,7 +691,9 @@ Public Class Form1
         System.Diagnostics.Process.Start(AppData + "\bin\" + NomeDreamSeeker + ".exe", IP)
       Else
         MsgBox("Algo deu errado, precisaremos atualizar novamente")
+        Jogar.Enabled = False
         Atualizar()
+        Exit Sub
       End If
     Else
       MsgBox(MsgOffline)

@@ -28,8 +28,28 @@ Public Class Ramos
       f.Jogar.PerformClick()
       Assert.Equal({"Algo deu errado, precisaremos atualizar novamente"}, c.Mensagens)
       Assert.Equal("Baixando atualizações (Core)", f.Progresso.Text)
-      Assert.True(f.IsDisposed)
-      Assert.True(Cenario.Esperar(Function() File.Exists(cliente)))
+      Assert.True(Cenario.Esperar(Function() f.Progresso.Text = "Atualização Concluída"))
+      Assert.False(f.IsDisposed)
+      Assert.True(File.Exists(cliente))
+    End Using
+  End Sub
+
+  ' A download that the server doesn't have: the launcher tells the player and closes, and marks nothing as done.
+  <Theory>
+  <InlineData("TheLS.rsc", "Erro:LN363 Não foi possível atualizar, tente novamente e caso o erro persista baixe a nova versão do site do jogo!")>
+  <InlineData("directx", "Erro:LN99 Não foi possivel instalar o DirectX, reinicie seu computador")>
+  <InlineData("Update.exe", "Erro:LN145 Não foi possivel atualizar! Favor baixe a nova versão do site do jogo")>
+  Sub DownloadQueFalha_AvisaEFecha(arquivo As String, mensagem As String)
+    Using c As New Cenario(directxInstalado:=arquivo <> "directx")
+      If arquivo = "Update.exe" Then c.Editar("cliente.txt", "VersaoLauncher ""1.0.16""", "VersaoLauncher ""1.0.17""")
+      Cenario.Apagar(Path.Combine(c.Dados, arquivo))
+      File.Delete(Path.Combine(c.Dados, arquivo))
+      Dim f = c.Abrir()
+      If f.AtualizarBtn.Visible Then f.AtualizarBtn.PerformClick()
+      Assert.True(Cenario.Esperar(Function() f.IsDisposed, 10))
+      Assert.Equal(mensagem, c.Mensagens.Last())
+      Dim versao = Path.Combine(c.AppData, "VersaoJogo.txt")
+      Assert.False(File.Exists(versao) AndAlso File.ReadAllText(versao) = "1.0")
     End Using
   End Sub
 
