@@ -79,7 +79,7 @@ Public Class Form1
     'Pegar o url de download do DirectX
     Dim c As Integer
     Dim DecryptedDownloadUrlHost As String
-    Dim DecryptedDownloadUrlCliente As String = ""
+    Dim DecryptedDownloadUrlDirectX As String = ""
     Dim cryptTxt = Host
     DecryptedDownloadUrlHost = PasswordDecrypt(cryptTxt, "<HOST_KEY>")
 
@@ -93,14 +93,14 @@ Public Class Form1
     For Each fan As String In wordArray
       c = c + 1
       If c = 6 Then
-        DecryptedDownloadUrlCliente = fan
+        DecryptedDownloadUrlDirectX = fan
       End If
     Next fan
 
-    Dim regkeyLicenseAgreeemnt As Microsoft.Win32.RegistryKey
-    regkeyLicenseAgreeemnt = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\DirectX")
+    Dim regkeyDirectX As Microsoft.Win32.RegistryKey
+    regkeyDirectX = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\DirectX")
 
-    Dim directxVersionStr As String = regkeyLicenseAgreeemnt.GetValue("Version").ToString()
+    Dim directxVersionStr As String = regkeyDirectX.GetValue("Version").ToString()
     If directxVersionStr Is Nothing Or Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) +
                            "\d3dx9_43.dll") Or Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) +
                            "\D3DX9_43.dll") Then
@@ -116,7 +116,7 @@ Public Class Form1
       Dim wb = New WebClient
       AddHandler wb.DownloadProgressChanged, AddressOf BaixandoDirectX
       AddHandler wb.DownloadFileCompleted, AddressOf TerminouDownloadDirectX
-      wb.DownloadFileAsync(New Uri(DecryptedDownloadUrlCliente), AppData + "\directx.zip")
+      wb.DownloadFileAsync(New Uri(DecryptedDownloadUrlDirectX), AppData + "\directx.zip")
     Else
       ChecarAtualizacaoLauncher()
     End If
@@ -233,10 +233,10 @@ Public Class Form1
       JogoAtualizado = "0"
     End If
 
-    Dim regkeyLicenseAgreeemnt As Microsoft.Win32.RegistryKey
-    regkeyLicenseAgreeemnt = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\DirectX")
+    Dim regkeyDirectX As Microsoft.Win32.RegistryKey
+    regkeyDirectX = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\DirectX")
 
-    Dim directxVersionStr As String = regkeyLicenseAgreeemnt.GetValue("Version").ToString()
+    Dim directxVersionStr As String = regkeyDirectX.GetValue("Version").ToString()
 
     If Not File.Exists(AppData + "\bin\" + NomeDreamSeeker + ".exe") Or directxVersionStr Is Nothing Or Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) +
                            "\d3dx9_43.dll") Or Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) +
@@ -271,10 +271,10 @@ Public Class Form1
   End Sub
 
   Private Sub Atualizar()
-    Dim Atulizador As String = AppData + "\bin.zip"
+    Dim zip As String = AppData + "\bin.zip"
 
-    If File.Exists(Atulizador) Then
-      System.IO.File.Delete(Atulizador)
+    If File.Exists(zip) Then
+      System.IO.File.Delete(zip)
     End If
     'Atualizar bin
     'Baixar Bin
@@ -285,8 +285,8 @@ Public Class Form1
       Dim wr = New WebClient
       AddHandler wr.DownloadProgressChanged, AddressOf BaixandoBin
       AddHandler wr.DownloadFileCompleted, AddressOf TerminouDownloadBin
-      wr.DownloadFileAsync(New Uri(UrlByond), Atulizador)
-      SetAttr(Atulizador, vbHidden)
+      wr.DownloadFileAsync(New Uri(UrlByond), zip)
+      SetAttr(zip, vbHidden)
 
       If Not System.IO.Directory.Exists(AppData + "\bin") Then
         MkDir(AppData + "\bin")
@@ -388,15 +388,15 @@ Public Class Form1
       End Try
     End If
 
-    Dim dd As String = AppData + "\directx.zip"
+    Dim zip As String = AppData + "\directx.zip"
     If x.Error IsNot Nothing Then
       MsgBox("Erro:LN99 Não foi possivel instalar o DirectX, reinicie seu computador")
       Me.Invoke(New MethodInvoker(AddressOf Me.Close))
       Exit Sub
     End If
-    ZipFile.ExtractToDirectory(dd, pasta)
-    If File.Exists(dd) = True Then
-      System.IO.File.Delete(dd)
+    ZipFile.ExtractToDirectory(zip, pasta)
+    If File.Exists(zip) = True Then
+      System.IO.File.Delete(zip)
     End If
     MsgBox("Você não tem o DirectX apropriado instalado no seu computador, iremos iniciar o instalador pra você, mantenha o launcher aberto.")
     System.Diagnostics.Process.Start(AppData + "\directx\DXSETUP.exe")
@@ -404,11 +404,11 @@ Public Class Form1
     Dim Fechar = 1
     While Fechar = 1
       Fechar = 0
-      Dim processName As Process()
-      processName = Process.GetProcessesByName("DXSETUP")
-      For Each cookie As Process In processName
+      Dim processos As Process()
+      processos = Process.GetProcessesByName("DXSETUP")
+      For Each processo As Process In processos
         Fechar = 1
-      Next cookie
+      Next processo
       Progresso.Text = "Aguardando instalação do Direct X"
       ESPERA(100)
     End While
@@ -419,10 +419,7 @@ Public Class Form1
   End Sub
 
   Private Sub TerminouDownloadUpdater(sender As Object, x As System.ComponentModel.AsyncCompletedEventArgs)
-    Dim s As String = Nome
-    Console.WriteLine("The initial string: '{0}'", s)
-    s = Nome.Replace(" ", "_")
-    Console.WriteLine("The final string: '{0}'", s)
+    Dim NomeSemEspacos As String = Nome.Replace(" ", "_")
     If x.Error IsNot Nothing Then
       MsgBox("Erro:LN145 Não foi possivel atualizar! Favor baixe a nova versão do site do jogo")
       Me.Invoke(New MethodInvoker(AddressOf Me.Close))
@@ -432,7 +429,7 @@ Public Class Form1
     If Not IO.File.Exists(Application.StartupPath + "\Update.exe") Then
       ChecarAtualizacaoLauncher()
     Else
-      Process.Start(Application.StartupPath + "\Update.exe", UrlLauncher + "," + s)
+      Process.Start(Application.StartupPath + "\Update.exe", UrlLauncher + "," + NomeSemEspacos)
       Me.Invoke(New MethodInvoker(AddressOf Me.Close))
     End If
 
@@ -716,7 +713,7 @@ Public Class Form1
     Dim response As Integer
     response = MessageBox.Show("Isso irá remover e baixar novamente todos os arquivos do jogo, tem certeza?" _
                                    , "Reparar: confirmação", MessageBoxButtons.YesNo)
-    If response = 6 Then
+    If response = DialogResult.Yes Then
 
       Progresso.Text = "Reparando"
       Reparar.Enabled = False
