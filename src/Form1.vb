@@ -136,7 +136,7 @@ Public Class Form1
     End If
 
     If VersaoLauncher = VersaoLauncherAtual = False And Atualizando = False Then
-      BarraDeDownload.Value = "0"
+      BarraDeDownload.Value = 0
       Progresso.Text = "Atualização Disponível (Launcher)"
       AtualizarBtn.Visible = True
       AtualizarBtn.Enabled = True
@@ -200,7 +200,7 @@ Public Class Form1
     Using reader = New StreamReader(Caminho)
       Dim Txt As String = reader.ReadLine()
       If VersaoJogo <> Txt Then
-        BarraDeDownload.Value = "0"
+        BarraDeDownload.Value = 0
         JogoAtualizado = "0"
       End If
     End Using
@@ -221,7 +221,7 @@ Public Class Form1
     Using reader = New StreamReader(Caminho_Byond)
       Dim Txt As String = reader.ReadLine()
       If VersaoByond <> Txt Then
-        BarraDeDownload.Value = "0"
+        BarraDeDownload.Value = 0
         ByondAtualizado = "0"
       End If
     End Using
@@ -229,7 +229,7 @@ Public Class Form1
     Dim CaminhoRsc = System.Environment.GetFolderPath(
   Environment.SpecialFolder.MyDocuments) + "\BYOND\cache\" + Rsc
     If Not File.Exists(CaminhoRsc) Then
-      BarraDeDownload.Value = "0"
+      BarraDeDownload.Value = 0
       JogoAtualizado = "0"
     End If
 
@@ -241,13 +241,13 @@ Public Class Form1
     If Not File.Exists(AppData + "\bin\" + NomeDreamSeeker + ".exe") Or directxVersionStr Is Nothing Or Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) +
                            "\d3dx9_43.dll") Or Not File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) +
                            "\D3DX9_43.dll") Then
-      BarraDeDownload.Value = "0"
+      BarraDeDownload.Value = 0
       ByondAtualizado = "0"
     End If
     If ByondAtualizado = "1" And JogoAtualizado = "1" And File.Exists(AppData + "\bin\" + NomeDreamSeeker + ".exe") Then
 
       Progresso.Text = "Jogo atualizado e pronto"
-      BarraDeDownload.Value = "100"
+      BarraDeDownload.Value = 100
       Jogar.Enabled = True
       AtualizarBtn.Visible = False
       AtualizarBtn.Enabled = False
@@ -293,8 +293,7 @@ Public Class Form1
       End If
       Try
         If System.IO.Directory.Exists(AppData + "\bin") Then
-          Dim files As String() = New String(-1) {}
-          files = System.IO.Directory.GetFiles(AppData + "\bin", "*.*")
+          Dim files As String() = System.IO.Directory.GetFiles(AppData + "\bin", "*.*")
           For i As Integer = 0 To files.Length - 1
             System.IO.File.Delete(files(i))
           Next
@@ -339,32 +338,32 @@ Public Class Form1
   End Sub
 
   Private Sub BaixandoDirectX(sender As Object, e As System.Net.DownloadProgressChangedEventArgs)
-    Dim BaixadoF As Double = [Double].Parse(e.BytesReceived.ToString())
-    Dim TodoF As Double = [Double].Parse(e.TotalBytesToReceive.ToString())
+    Dim BaixadoF As Double = e.BytesReceived
+    Dim TodoF As Double = e.TotalBytesToReceive
     Dim Percentagem As Double = BaixadoF / TodoF * 100
-    If TodoF > 0 Then BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
+    If TodoF > 0 Then BarraDeDownload.Value = CInt(Math.Truncate(Percentagem))
   End Sub
 
   Private Sub BaixandoUpdater(sender As Object, e As System.Net.DownloadProgressChangedEventArgs)
-    Dim BaixadoF As Double = [Double].Parse(e.BytesReceived.ToString())
-    Dim TodoF As Double = [Double].Parse(e.TotalBytesToReceive.ToString())
+    Dim BaixadoF As Double = e.BytesReceived
+    Dim TodoF As Double = e.TotalBytesToReceive
     Dim Percentagem As Double = BaixadoF / TodoF * 100
-    If TodoF > 0 Then BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
+    If TodoF > 0 Then BarraDeDownload.Value = CInt(Math.Truncate(Percentagem))
   End Sub
 
   Private Sub BaixandoBin(sender As Object, e As System.Net.DownloadProgressChangedEventArgs)
-    Dim BaixadoF As Double = [Double].Parse(e.BytesReceived.ToString())
-    Dim TodoF As Double = [Double].Parse(e.TotalBytesToReceive.ToString())
+    Dim BaixadoF As Double = e.BytesReceived
+    Dim TodoF As Double = e.TotalBytesToReceive
     Dim Percentagem As Double = BaixadoF / TodoF * 100
-    If TodoF > 0 Then BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
+    If TodoF > 0 Then BarraDeDownload.Value = CInt(Math.Truncate(Percentagem))
   End Sub
 
 
   Private Sub BaixandoRsc(sender As Object, e As System.Net.DownloadProgressChangedEventArgs)
-    Dim BaixadoF As Double = [Double].Parse(e.BytesReceived.ToString())
-    Dim TodoF As Double = [Double].Parse(e.TotalBytesToReceive.ToString())
+    Dim BaixadoF As Double = e.BytesReceived
+    Dim TodoF As Double = e.TotalBytesToReceive
     Dim Percentagem As Double = BaixadoF / TodoF * 100
-    If TodoF > 0 Then BarraDeDownload.Value = Integer.Parse(Math.Truncate(Percentagem).ToString())
+    If TodoF > 0 Then BarraDeDownload.Value = CInt(Math.Truncate(Percentagem))
   End Sub
 
   Private Sub TerminouDownloadDirectX(sender As Object, x As System.ComponentModel.AsyncCompletedEventArgs)
@@ -375,8 +374,7 @@ Public Class Form1
     Else
       Try
         If System.IO.Directory.Exists(pasta) Then
-          Dim files As String() = New String(-1) {}
-          files = System.IO.Directory.GetFiles(pasta, "*.*")
+          Dim files As String() = System.IO.Directory.GetFiles(pasta, "*.*")
           For i As Integer = 0 To files.Length - 1
             System.IO.File.Delete(files(i))
           Next
@@ -443,8 +441,7 @@ Public Class Form1
     Progresso.Text = "Extraindo arquivos"
     Try
       If System.IO.Directory.Exists(AppData + "\bin") Then
-        Dim files As String() = New String(-1) {}
-        files = System.IO.Directory.GetFiles(AppData + "\bin", "*.*")
+        Dim files As String() = System.IO.Directory.GetFiles(AppData + "\bin", "*.*")
         For i As Integer = 0 To files.Length - 1
           System.IO.File.Delete(files(i))
         Next
@@ -721,8 +718,7 @@ Public Class Form1
       Jogar.Enabled = False
       Try
         If System.IO.Directory.Exists(AppData) Then
-          Dim files As String() = New String(-1) {}
-          files = System.IO.Directory.GetFiles(AppData, "*.*")
+          Dim files As String() = System.IO.Directory.GetFiles(AppData, "*.*")
           For i As Integer = 0 To files.Length - 1
             System.IO.File.Delete(files(i))
           Next
@@ -738,8 +734,7 @@ Public Class Form1
         Try
           If System.IO.Directory.Exists(System.Environment.GetFolderPath(
                        Environment.SpecialFolder.MyDocuments) + "\BYOND") Then
-            Dim files As String() = New String(-1) {}
-            files = System.IO.Directory.GetFiles(System.Environment.GetFolderPath(
+            Dim files As String() = System.IO.Directory.GetFiles(System.Environment.GetFolderPath(
                        Environment.SpecialFolder.MyDocuments) + "\BYOND", "*.*")
             For i As Integer = 0 To files.Length - 1
               System.IO.File.Delete(files(i))
