@@ -90,12 +90,12 @@ Public Class Form1
     Dim wordArray As String() = DecryptedDownloadUrlHost.Split(delimeterChars, StringSplitOptions.RemoveEmptyEntries)
 
     'Use For Each loop over words
-    For Each fan As String In wordArray
+    For Each word As String In wordArray
       c = c + 1
       If c = 6 Then
-        DecryptedDownloadUrlDirectX = fan
+        DecryptedDownloadUrlDirectX = word
       End If
-    Next fan
+    Next word
 
     Dim regkeyDirectX As Microsoft.Win32.RegistryKey
     regkeyDirectX = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\DirectX")
@@ -158,12 +158,12 @@ Public Class Form1
       Dim wordArray As String() = DecryptedDownloadUrlHost.Split(delimeterChars, StringSplitOptions.RemoveEmptyEntries)
       DecryptedDownloadUrlUpdater = ""
       'Use For Each loop over words
-      For Each fan As String In wordArray
+      For Each word As String In wordArray
         c = c + 1
         If c = 4 Then
-          DecryptedDownloadUrlUpdater = fan
+          DecryptedDownloadUrlUpdater = word
         End If
-      Next fan
+      Next word
 
       Progresso.Text = "Baixando Updater"
       'Baixar Bin
@@ -558,12 +558,12 @@ Public Class Form1
       Dim wordArray As String() = DecryptedDownloadUrlHost.Split(delimeterChars, StringSplitOptions.RemoveEmptyEntries)
 
       'Use For Each loop over words
-      For Each fan As String In wordArray
+      For Each word As String In wordArray
         c = c + 1
         If c = PosicaoCliente Then
-          SiteCliente = fan
+          SiteCliente = word
         End If
-      Next fan
+      Next word
 
     Catch ex As Exception
       MsgBox("Erro:LN442 Servidor não está respondendo")
@@ -589,33 +589,33 @@ Public Class Form1
       Dim delimeterChars() As Char = (delimiters & ControlChars.Quote)
       Dim wordArray As String() = DecryptedFileContent.Split(delimeterChars, StringSplitOptions.RemoveEmptyEntries)
       'Use For Each loop over words
-      For Each fan As String In wordArray
+      For Each word As String In wordArray
         c = c + 1
         If c = 2 Then
-          VersaoJogo = fan
+          VersaoJogo = word
         End If
         If c = 4 Then
-          UrlJogo = fan
+          UrlJogo = word
         End If
         If c = 6 Then
-          VersaoByond = fan
+          VersaoByond = word
         End If
         If c = 8 Then
-          UrlByond = fan
+          UrlByond = word
         End If
         If c = 10 Then
-          VersaoLauncher = fan
+          VersaoLauncher = word
         End If
         If c = 12 Then
-          UrlLauncher = fan
+          UrlLauncher = word
         End If
         If c = 14 Then
-          MsgOffline = fan
+          MsgOffline = word
         End If
         If c = 16 Then
-          IP = fan
+          IP = word
         End If
-      Next fan
+      Next word
 
     Catch ex As Exception
       MsgBox("Erro:LN485 Servidor não está respondendo")
@@ -796,16 +796,16 @@ Public Class Form1
   End Sub
 
   Private Shared Function PasswordEncrypt(ByVal inText As String, ByVal key As String) As String
-    Dim stub() As Byte = System.Text.Encoding.Unicode.GetBytes(inText)
+    Dim bytes() As Byte = System.Text.Encoding.Unicode.GetBytes(inText)
     Using Aes As System.Security.Cryptography.Aes = System.Security.Cryptography.Aes.Create()
-      Dim Icr As New System.Security.Cryptography.Rfc2898DeriveBytes(key,
+      Dim keyDerivation As New System.Security.Cryptography.Rfc2898DeriveBytes(key,
             System.Text.Encoding.ASCII.GetBytes("<SALT_PLACEHOLDER>"))
-      Aes.Key = Icr.GetBytes(32)
-      Aes.IV = Icr.GetBytes(16)
+      Aes.Key = keyDerivation.GetBytes(32)
+      Aes.IV = keyDerivation.GetBytes(16)
       Using mstrm As New System.IO.MemoryStream
         Using cstrm As New System.Security.Cryptography.CryptoStream _
               (mstrm, Aes.CreateEncryptor, System.Security.Cryptography.CryptoStreamMode.Write)
-          cstrm.Write(stub, 0, stub.Length)
+          cstrm.Write(bytes, 0, bytes.Length)
           cstrm.Close()
         End Using
         inText = Convert.ToBase64String(mstrm.ToArray)
@@ -815,18 +815,18 @@ Public Class Form1
   End Function
 
   Private Shared Function PasswordDecrypt(ByVal cryptTxt As String, ByVal key As String) As String
-    Dim stub() As Byte
+    Dim bytes() As Byte
     cryptTxt = cryptTxt.Replace(" ", "+")
-    stub = Convert.FromBase64String(cryptTxt)
+    bytes = Convert.FromBase64String(cryptTxt)
     Using Aes As System.Security.Cryptography.Aes = System.Security.Cryptography.Aes.Create()
-      Dim Icr As New System.Security.Cryptography.Rfc2898DeriveBytes(key,
+      Dim keyDerivation As New System.Security.Cryptography.Rfc2898DeriveBytes(key,
                     System.Text.Encoding.ASCII.GetBytes("<SALT_PLACEHOLDER>"))
-      Aes.Key = Icr.GetBytes(32)
-      Aes.IV = Icr.GetBytes(16)
+      Aes.Key = keyDerivation.GetBytes(32)
+      Aes.IV = keyDerivation.GetBytes(16)
       Using mstrm As New System.IO.MemoryStream
         Using cstrm As New System.Security.Cryptography.CryptoStream _
               (mstrm, Aes.CreateDecryptor, System.Security.Cryptography.CryptoStreamMode.Write)
-          cstrm.Write(stub, 0, stub.Length)
+          cstrm.Write(bytes, 0, bytes.Length)
           cstrm.Close()
         End Using
         cryptTxt = System.Text.Encoding.Unicode.GetString(mstrm.ToArray)
